@@ -65,6 +65,7 @@ Public Class CTechnologieWMP
         ' Creation may have failed, so check again before use.
         If playerWMP Is Nothing Then Exit Sub
         Try
+            playerWMP.URL = filename
         Catch e As Exception
             MessageBox.Show(e.Message)
         End Try

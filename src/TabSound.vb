@@ -170,13 +170,13 @@ Public Class TabSound
         Dim techno As Integer
 
         If (RadioFlashVideo.Checked) Then
-            techno = ZalteNo.OBJSnd.Technologies.FlashSWF
+            techno = ZalteNo.OBJSnd.TechnoFlashVideo
         ElseIf (RadioWMP.Checked) Then
-            techno = ZalteNo.OBJSnd.Technologies.WindowsMedia
+            techno = ZalteNo.OBJSnd.TechoWindowsMediaPlayer
         ElseIf (RadioQuickTime.Checked) Then
-            techno = ZalteNo.OBJSnd.Technologies.Quicktime
+            techno = ZalteNo.OBJSnd.TechoQuicktime
         ElseIf (RadioHTML5Audio.Checked) Then
-            techno = ZalteNo.OBJSnd.Technologies.HTML5Audio
+            techno = ZalteNo.OBJSnd.TechoHTML5Audio
         End If
 
         m_video.CreateTechnologieObject(techno)
@@ -218,7 +218,7 @@ Public Class TabSound
         SelectPlayer()
 
         LMWebCreatorCommon.Context.AppCtx.Kernel.PushUndoModifyObject(m_objwrp, False)
-        m_video.m_technologieflag = ZalteNo.OBJSnd.Technologies.FlashSWF
+        m_video.m_technologieflag = ZalteNo.OBJSnd.TechnoFlashVideo
         LMWebCreatorCommon.Context.AppCtx.Kernel.ReflectSizeChange(m_objwrp.objectname)
     End Sub
 
@@ -230,7 +230,7 @@ Public Class TabSound
 
 
         LMWebCreatorCommon.Context.AppCtx.Kernel.PushUndoModifyObject(m_objwrp, False)
-        m_video.m_technologieflag = ZalteNo.OBJSnd.Technologies.WindowsMedia
+        m_video.m_technologieflag = ZalteNo.OBJSnd.TechoWindowsMediaPlayer
         LMWebCreatorCommon.Context.AppCtx.Kernel.ReflectSizeChange(m_objwrp.objectname)
     End Sub
 
@@ -242,7 +242,7 @@ Public Class TabSound
 
 
         LMWebCreatorCommon.Context.AppCtx.Kernel.PushUndoModifyObject(m_objwrp, False)
-        m_video.m_technologieflag = ZalteNo.OBJSnd.Technologies.Quicktime
+        m_video.m_technologieflag = ZalteNo.OBJSnd.TechoQuicktime
         LMWebCreatorCommon.Context.AppCtx.Kernel.ReflectSizeChange(m_objwrp.objectname)
     End Sub
 
@@ -254,7 +254,7 @@ Public Class TabSound
 
 
         LMWebCreatorCommon.Context.AppCtx.Kernel.PushUndoModifyObject(m_objwrp, False)
-        m_video.m_technologieflag = ZalteNo.OBJSnd.Technologies.HTML5Audio
+        m_video.m_technologieflag = ZalteNo.OBJSnd.TechoHTML5Audio
         LMWebCreatorCommon.Context.AppCtx.Kernel.ReflectSizeChange(m_objwrp.objectname)
     End Sub
 
