@@ -20,7 +20,6 @@ Public MustInherit Class CTechnologie
 
     Public Overridable Sub PlayerCreate(ByVal p As System.Windows.Forms.Panel)
         m_panPreview = p
-        m_panPreview.Visible = True
     End Sub
 
     ''' <summary>
