@@ -95,7 +95,6 @@ Public Class OBJSnd
                 Me.m_autostart = CBool(words(0))
                 Me.m_controlbar = CBool(words(1))
                 Me.m_contextmenu = CBool(words(2))
-                Me.m_contextmenu = True
 
                 fio.LoadStringW(str)
                 words = str.Split(New Char() {" "c})

@@ -17,9 +17,9 @@ Public Class JobTests
     <Fact>
     Public Sub OpenPageReadsSettingsAndReportsMissingFile()
         Dim snd As OBJSnd = NewSound()
-        Assert.True(Load(snd, "SOUNDS\gone.mp3", "0 0 1", "2 1"))
+        Assert.True(Load(snd, "SOUNDS\gone.mp3", "0 0 0", "2 1"))
         Assert.Equal(Folder & "SOUNDS\gone.mp3", snd.m_filename)
-        Assert.Equal({False, False, True}, {snd.m_autostart, snd.m_controlbar, snd.m_loop})
+        Assert.Equal({False, False, False, True}, {snd.m_autostart, snd.m_controlbar, snd.m_contextmenu, snd.m_loop})
         Assert.Equal(OBJSnd.TechoQuicktime, snd.m_technologieflag)
         Assert.Equal(16, snd.m_objectwrp.h)
         Assert.Equal({Folder & "SOUNDS\gone.mp3"}, Kernel.MissingFiles)
