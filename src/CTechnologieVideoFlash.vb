@@ -89,10 +89,13 @@ Public Class CTechnologieVideoFlash
         ' Only the bare file name goes into the query string, so the player copy is placed in the
         ' video's own folder.
         arr = fip.Directory.FullName & "\lmplayer.swf"
+        ' The previous preview's copy goes first, so one from another folder is not left behind.
+        RemoveFile()
         Try
-            ' File.Copy does not overwrite; if the copy already exists the error is ignored and
-            ' that file is loaded.
+            ' File.Copy does not overwrite; if a file is already there the error is ignored and
+            ' that file is loaded, but only a copy made here is deleted later.
             File.Copy(dep, arr)
+            fi_ToRemove = New FileInfo(arr)
         Catch e As Exception
         End Try
         Try
@@ -101,7 +104,6 @@ Public Class CTechnologieVideoFlash
             Me.playerFlashVideo.LoadMovie(0, arr & "?file=" & fip.Name & "&autostart=true")
         Catch e As Exception
         End Try
-        fi_ToRemove = New FileInfo(arr)
     End Sub
 
     Public Sub WriteParam(ByVal fio As KernFileIO.KernFileIO)

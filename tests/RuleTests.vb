@@ -103,6 +103,15 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub FlashPreviewKeepsPlayerFileItDidNotCopy()
+        Dim snd As OBJSnd = NewSound()
+        snd.m_filename = SoundFile("a.wav")
+        File.WriteAllText(Folder & "lmplayer.swf", "own")
+        ShowTab(snd).Finish()
+        Assert.Equal("own", File.ReadAllText(Folder & "lmplayer.swf"))
+    End Sub
+
+    <Fact>
     Public Sub TabCheckBoxesStoreSettingWithUndo()
         Dim snd As OBJSnd = NewSound()
         Dim tab As TabSound = ShowTab(snd)
