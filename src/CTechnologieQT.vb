@@ -43,7 +43,8 @@ Public Class CTechnologieQT
             ' The control starts with no movie; PlayerLoadFile sets the URL.
             playerQT.URL = ""
         Catch ex As Exception
-
+            ' A control that failed to set up is dropped, so PlayerLoadFile finds no player.
+            playerQT = Nothing
         End Try
         m_panPreview.Show()
     End Sub
