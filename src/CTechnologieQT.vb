@@ -59,6 +59,7 @@ Public Class CTechnologieQT
 
             End Try
             m_panPreview.Controls.Remove(playerQT)
+            playerQT.Dispose()
             playerQT = Nothing
         End If
         MyBase.PlayerDestroy()

@@ -35,9 +35,10 @@ Public Class CTechnologieVideoFlash
 
     Public Overrides Sub PlayerCreate(ByVal p As System.Windows.Forms.Panel)
         ' Unlike the other variants there is no early exit: each call builds a new Flash control,
-        ' and Controls.Clear drops the previous one from the panel.
+        ' and the previous one is disposed and dropped from the panel.
         p.Height = m_bmpCB1.Height + 4
         MyBase.PlayerCreate(p)
+        If Not playerFlashVideo Is Nothing Then playerFlashVideo.Dispose()
         Me.m_panPreview.Controls.Clear()
         Try
             Me.playerFlashVideo = New AxShockwaveFlashObjects.AxShockwaveFlash

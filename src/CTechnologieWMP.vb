@@ -50,6 +50,7 @@ Public Class CTechnologieWMP
 
             End Try
             m_panPreview.Controls.Remove(playerWMP)
+            playerWMP.Dispose()
             playerWMP = Nothing
         End If
         MyBase.PlayerDestroy()
