@@ -160,9 +160,8 @@ Public Class CTechnologieVideoFlash
             newName = m_kernel.FileToRelatifPathWeb(newName)
             source = pla & "?file=" & newName
         Else
-            ' With no file the query still carries file='' so the player gets an explicit empty
-            ' value.
-            source = pla & "?file=''"
+            ' With no file the query still carries file, with an empty value.
+            source = pla & "?file="
         End If
         If m_video.m_autostart Then
             source = source & "&autostart=true"
