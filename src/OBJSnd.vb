@@ -24,10 +24,10 @@ Public Class OBJSnd
     ''' changes how existing pages load.
     ''' </summary>
     Public Const TechnoFlashVideo As Integer = 0
-    Public Const TechoWindowsMediaPlayer As Integer = 1
-    Public Const TechoQuicktime As Integer = 2
-    Public Const TechoHTML5Video As Integer = 3
-    Public Const TechoHTML5Audio As Integer = 4
+    Public Const TechnoWindowsMediaPlayer As Integer = 1
+    Public Const TechnoQuicktime As Integer = 2
+    Public Const TechnoHTML5Video As Integer = 3
+    Public Const TechnoHTML5Audio As Integer = 4
     Public m_technologieflag As Integer = TechnoFlashVideo
     Public m_technologieObject As CTechnologie = Nothing
     Public m_lasttechnologieObject As CTechnologie = Nothing
@@ -44,7 +44,7 @@ Public Class OBJSnd
         ' Mobile pages default to full-width HTML5 audio with a 3-pixel top and bottom margin and
         ' no autostart.
         If Context.CoreCtx.IsMobile Then
-            m_technologieflag = TechoHTML5Audio
+            m_technologieflag = TechnoHTML5Audio
             m_objectwrp.floating = 1
             m_objectwrp.margin_top = 3
             m_objectwrp.margin_bottom = 3
@@ -212,13 +212,13 @@ Public Class OBJSnd
         Select Case techno
             Case TechnoFlashVideo
                 m_technologieObject = New CTechnologieVideoFlash(m_kernel, Me, m_ResMan)
-            Case TechoWindowsMediaPlayer
+            Case TechnoWindowsMediaPlayer
                 m_technologieObject = New CTechnologieWMP(m_kernel, Me, m_ResMan)
-            Case TechoQuicktime
+            Case TechnoQuicktime
                 m_technologieObject = New CTechnologieQT(m_kernel, Me, m_ResMan)
-            Case TechoHTML5Video
+            Case TechnoHTML5Video
                 m_technologieObject = New CTechnologieHTML5Video(m_kernel, Me, m_ResMan)
-            Case TechoHTML5Audio
+            Case TechnoHTML5Audio
                 m_technologieObject = New CTechnologieHTML5Audio(m_kernel, Me, m_ResMan)
         End Select
 

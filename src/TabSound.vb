@@ -172,11 +172,11 @@ Public Class TabSound
         If (RadioFlashVideo.Checked) Then
             techno = ZalteNo.OBJSnd.TechnoFlashVideo
         ElseIf (RadioWMP.Checked) Then
-            techno = ZalteNo.OBJSnd.TechoWindowsMediaPlayer
+            techno = ZalteNo.OBJSnd.TechnoWindowsMediaPlayer
         ElseIf (RadioQuickTime.Checked) Then
-            techno = ZalteNo.OBJSnd.TechoQuicktime
+            techno = ZalteNo.OBJSnd.TechnoQuicktime
         ElseIf (RadioHTML5Audio.Checked) Then
-            techno = ZalteNo.OBJSnd.TechoHTML5Audio
+            techno = ZalteNo.OBJSnd.TechnoHTML5Audio
         End If
 
         m_video.CreateTechnologieObject(techno)
@@ -230,7 +230,7 @@ Public Class TabSound
 
 
         LMWebCreatorCommon.Context.AppCtx.Kernel.PushUndoModifyObject(m_objwrp, False)
-        m_video.m_technologieflag = ZalteNo.OBJSnd.TechoWindowsMediaPlayer
+        m_video.m_technologieflag = ZalteNo.OBJSnd.TechnoWindowsMediaPlayer
         LMWebCreatorCommon.Context.AppCtx.Kernel.ReflectSizeChange(m_objwrp.objectname)
     End Sub
 
@@ -242,7 +242,7 @@ Public Class TabSound
 
 
         LMWebCreatorCommon.Context.AppCtx.Kernel.PushUndoModifyObject(m_objwrp, False)
-        m_video.m_technologieflag = ZalteNo.OBJSnd.TechoQuicktime
+        m_video.m_technologieflag = ZalteNo.OBJSnd.TechnoQuicktime
         LMWebCreatorCommon.Context.AppCtx.Kernel.ReflectSizeChange(m_objwrp.objectname)
     End Sub
 
@@ -254,7 +254,7 @@ Public Class TabSound
 
 
         LMWebCreatorCommon.Context.AppCtx.Kernel.PushUndoModifyObject(m_objwrp, False)
-        m_video.m_technologieflag = ZalteNo.OBJSnd.TechoHTML5Audio
+        m_video.m_technologieflag = ZalteNo.OBJSnd.TechnoHTML5Audio
         LMWebCreatorCommon.Context.AppCtx.Kernel.ReflectSizeChange(m_objwrp.objectname)
     End Sub
 

@@ -20,7 +20,7 @@ Public Class JobTests
         Assert.True(Load(snd, "SOUNDS\gone.mp3", "0 0 0", "2 1"))
         Assert.Equal(Folder & "SOUNDS\gone.mp3", snd.m_filename)
         Assert.Equal({False, False, False, True}, {snd.m_autostart, snd.m_controlbar, snd.m_contextmenu, snd.m_loop})
-        Assert.Equal(OBJSnd.TechoQuicktime, snd.m_technologieflag)
+        Assert.Equal(OBJSnd.TechnoQuicktime, snd.m_technologieflag)
         Assert.Equal(16, snd.m_objectwrp.h)
         Assert.Equal({Folder & "SOUNDS\gone.mp3"}, Kernel.MissingFiles)
     End Sub
@@ -30,7 +30,7 @@ Public Class JobTests
         Dim snd As OBJSnd = NewSound()
         snd.m_filename = SoundFile("a.wav")
         snd.m_loop = True
-        snd.m_technologieflag = OBJSnd.TechoWindowsMediaPlayer
+        snd.m_technologieflag = OBJSnd.TechnoWindowsMediaPlayer
         snd.PreSave()
         Assert.True(File.Exists(Folder & "SOUNDS\a.wav"))
         Dim page As String = Written(Sub(fio) snd.Save(fio))
@@ -57,7 +57,7 @@ Public Class JobTests
     Public Sub ExportHtmlCopiesLocalFileIntoWebFolder()
         Dim snd As OBJSnd = NewSound()
         snd.m_filename = SoundFile("a.wav")
-        snd.m_technologieflag = OBJSnd.TechoWindowsMediaPlayer
+        snd.m_technologieflag = OBJSnd.TechnoWindowsMediaPlayer
         snd.GetDefaultWH(snd.m_objectwrp.w, snd.m_objectwrp.h)
         Dim html As String = Written(Sub(fio) snd.ExportHTMLLayoutObjectPre(fio, "", "", "", "Sound1", 0))
         Assert.True(File.Exists(Kernel.WebPath & "sounds\a.wav"))
@@ -83,7 +83,7 @@ Public Class JobTests
     <Fact>
     Public Sub TabPicksFileThroughDialogAndPreviewsIt()
         Dim snd As OBJSnd = NewSound()
-        snd.m_technologieflag = OBJSnd.TechoWindowsMediaPlayer
+        snd.m_technologieflag = OBJSnd.TechnoWindowsMediaPlayer
         Dim tab As TabSound = ShowTab(snd)
         Dim name As String = SoundFile("b.mp3")
         Find(tab, "txtFilename").Text = name
@@ -155,7 +155,7 @@ Public Class JobTests
         source.m_filename = "http://example.org/a.mp3"
         source.m_loop = True
         source.m_autostart = False
-        source.m_technologieflag = OBJSnd.TechoQuicktime
+        source.m_technologieflag = OBJSnd.TechnoQuicktime
         Dim copy As OBJSnd = NewSound()
         copy.CopyFrom(source)
         Assert.Equal({"http://example.org/a.mp3", "True", "False"}, {copy.m_filename, CStr(copy.m_loop), CStr(copy.m_autostart)})

@@ -10,7 +10,7 @@ Public Class RuleTests
     Public Sub MobileDefaultsAreFullWidthHtml5AudioWithoutAutostart()
         Dim snd As OBJSnd = NewSound(mobile:=True)
         Dim ob As CLMObject = snd.m_objectwrp
-        Assert.Equal(OBJSnd.TechoHTML5Audio, snd.m_technologieflag)
+        Assert.Equal(OBJSnd.TechnoHTML5Audio, snd.m_technologieflag)
         Assert.Equal({1, 3, 3, 0}, {ob.floating, ob.margin_top, ob.margin_bottom, ob.margin_left})
         Assert.True(ob.IsFullWidth)
         Assert.False(snd.m_autostart)
@@ -65,7 +65,7 @@ Public Class RuleTests
     <Fact>
     Public Sub Html5ElementFollowsSettingsAndKeepsFilesUnderWebFolder()
         Dim snd As OBJSnd = NewSound()
-        snd.m_technologieflag = OBJSnd.TechoHTML5Audio
+        snd.m_technologieflag = OBJSnd.TechnoHTML5Audio
         snd.m_filename = SoundFile("web\music\a.mp3")
         snd.m_controlbar = False
         snd.m_autostart = False
@@ -92,7 +92,7 @@ Public Class RuleTests
         Dim tab As TabSound = ShowTab(snd)
         Assert.EndsWith("lmplayer.swf?file=a.wav&autostart=true", CType(Find(tab, "panPreview").Controls(0), AxShockwaveFlashObjects.AxShockwaveFlash).Movie)
         CType(Find(tab, "RadioQuickTime"), RadioButton).Checked = True
-        Assert.Equal(OBJSnd.TechoQuicktime, snd.m_technologieflag)
+        Assert.Equal(OBJSnd.TechnoQuicktime, snd.m_technologieflag)
         Assert.Equal(16, snd.m_objectwrp.h)
         Assert.Equal({"ReflectPropertyChange Sound1", "PushUndoModifyObject Sound1", "ReflectSizeChange Sound1"}, Kernel.Calls)
         Dim player As AxQTOControlLib.AxQTControl = Find(tab, "panPreview").Controls(0)
