@@ -86,7 +86,7 @@ Public Class OBJSnd
             If words.Length <> 3 Then
                 m_loop = CBool(str)
                 ' Older files always play through Windows Media Player at a width of 300.
-                m_technologieflag = 1
+                m_technologieflag = TechnoWindowsMediaPlayer
                 m_objectwrp.w = 300
                 Me.m_controlbar = False
                 Me.m_contextmenu = True

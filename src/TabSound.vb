@@ -140,10 +140,10 @@ Public Class TabSound
         ' Any other flag value leaves the radio buttons as they were. If none is checked, techno
         ' keeps its default of 0.
         Select Case m_video.m_technologieflag
-            Case 0 : RadioFlashVideo.Checked = True
-            Case 1 : RadioWMP.Checked = True
-            Case 2 : RadioQuickTime.Checked = True
-            Case 4 : RadioHTML5Audio.Checked = True
+            Case ZalteNo.OBJSnd.TechnoFlashVideo : RadioFlashVideo.Checked = True
+            Case ZalteNo.OBJSnd.TechnoWindowsMediaPlayer : RadioWMP.Checked = True
+            Case ZalteNo.OBJSnd.TechnoQuicktime : RadioQuickTime.Checked = True
+            Case ZalteNo.OBJSnd.TechnoHTML5Audio : RadioHTML5Audio.Checked = True
         End Select
         ' This creates the preview player before ChangeFilenameInForm, which loads the file into
         ' it.
