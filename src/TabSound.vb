@@ -246,7 +246,7 @@ Public Class TabSound
         LMWebCreatorCommon.Context.AppCtx.Kernel.ReflectSizeChange(m_objwrp.objectname)
     End Sub
 
-    Private Sub RadioHTML5Video_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioHTML5Audio.CheckedChanged
+    Private Sub RadioHTML5Audio_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioHTML5Audio.CheckedChanged
         If Not m_blnInitDone Then Exit Sub
         If Not RadioHTML5Audio.Checked Then Exit Sub
 
