@@ -82,7 +82,6 @@ Public Class CTechnologieQT
 
         ' AutoPlay is set after the URL and takes the string "True".
         playerQT.AutoPlay = "True"
-        Exit Sub
     End Sub
 
     ''' <summary>

@@ -74,9 +74,7 @@ Public Class CTechnologieVideoFlash
             If filename = "" Then
                 Exit Sub
             End If
-            If File.Exists(filename) Then
-
-            Else
+            If Not File.Exists(filename) Then
                 Exit Sub
             End If
         Catch e As Exception

@@ -164,8 +164,6 @@ Public Class OBJSnd
         End If
 
         MyBase.ExportCSSObject(fio, strCSSObj, strCSSFrame, userid, zindex, visible, x, y, w, h)
-        If Not Context.CoreCtx.IsMobile Then
-        End If
     End Function
 
     Public Overrides Function ExportToDHTML(ByVal fio As KernFileIO.KernFileIO, ByVal userid As String, ByVal strBaseParam As String) As Boolean

@@ -51,8 +51,6 @@ Public Class TabSound
         ' and URLs are not. Because And does not short-circuit, m_filename must not be Nothing.
         If (m_video.m_filename.Length > 0 And m_video.m_filename.IndexOf("\") <> -1) Then
             m_video.m_technologieObject.PlayerLoadFile(m_video.m_filename)
-        Else
-
         End If
 
     End Sub
@@ -78,7 +76,6 @@ Public Class TabSound
         ChangeFilenameInForm()
 
 
-        Exit Sub
     End Sub
 
     Sub butFNSelUp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butFNSelUp.Click
@@ -301,7 +298,6 @@ Public Class TabSound
                         m_video.m_technologieObject.PlayerLoadFile(m_video.m_filename)
                     End If
                 End If
-            Else
             End If
         Catch : End Try
     End Sub
